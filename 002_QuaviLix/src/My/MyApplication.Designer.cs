@@ -1,0 +1,62 @@
+using System.Linq;
+
+namespace QuaviLix.My {
+    [global::System.CodeDom.Compiler.GeneratedCodeAttribute("MyTemplate", "11.0.0.0")]
+    [global::System.ComponentModel.EditorBrowsable(global::System.ComponentModel.EditorBrowsableState.Never)]
+    internal class MyApplication : global::Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase {
+        [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.NoInlining | global::System.Runtime.CompilerServices.MethodImplOptions.NoOptimization)]
+        [global::System.STAThreadAttribute()]
+        [global::System.Diagnostics.DebuggerHiddenAttribute()]
+        [global::System.ComponentModel.EditorBrowsable(global::System.ComponentModel.EditorBrowsableState.Advanced)]
+        internal static void Main(string[] Args) {
+            global::System.Windows.Forms.Application.SetCompatibleTextRenderingDefault(global::Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase.UseCompatibleTextRendering);
+            global::QuaviLix.My.MyProject.Application.Run(Args);
+        }
+        private void MyApplication_Startup(object sender, global::Microsoft.VisualBasic.ApplicationServices.StartupEventArgs e) {
+            string[] args = global::System.Environment.GetCommandLineArgs();
+            if (args.Count() > 4) {
+                frmInstall frm = new frmInstall();
+                for (int i = 1; (i <= (args.Count() - 1)); i = (i + 1)) {
+                    string arg = args[i];
+                    if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/l", false) == 0) {
+                        frm.txtLocationKey.EditValue = args[(i + 1)];
+                    }
+                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/PTSVC", false) == 0) {
+                        frm.chkInstallPartsTrader.Checked = true;
+                    }
+                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/EMSSVC", false) == 0) {
+                        frm.chkInstallNEXEMS.Checked = true;
+                    }
+                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/DOCSVC", false) == 0) {
+                        frm.chkInstallNEXDOC.Checked = true;
+                    }
+                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/USER", false) == 0) {
+                        frm._username = args[(i + 1)];
+                    }
+                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/PASSWORD", false) == 0) {
+                        frm._password = args[(i + 1)];
+                    }
+                }
+                frm._consolemode = true;
+                frm.btnInstall_Click(null, null);
+                frm.Close();
+            }
+            else {
+                global::QuaviLix.My.MyProject.Application.MainForm = new frmInstall();
+            }
+        }
+        [global::System.Diagnostics.DebuggerStepThroughAttribute()]
+        public MyApplication() : 
+                base(global::Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows) {
+            this.Startup += new global::Microsoft.VisualBasic.ApplicationServices.StartupEventHandler(this.MyApplication_Startup);
+            this.IsSingleInstance = false;
+            this.EnableVisualStyles = true;
+            this.SaveMySettingsOnExit = true;
+            this.ShutdownStyle = global::Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses;
+        }
+        [global::System.Diagnostics.DebuggerStepThroughAttribute()]
+        protected override void OnCreateMainForm() {
+            this.MainForm = global::QuaviLix.My.MyProject.Forms.frmInstall;
+        }
+    }
+}
