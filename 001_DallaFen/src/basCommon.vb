@@ -84,6 +84,13 @@ Friend Module basCommon
         End If
     End Sub
 
+    ''' <summary>
+    ''' The folder of the service with this code, the one clsDistribution's AppCode sets
+    ''' </summary>
+    Public Function GetServiceEXEPath(AppCode As clsDistribution.SVCCODE) As String
+        Return New clsDistribution With {.AppCode = AppCode}._serviceDirectory
+    End Function
+
     Public Function FixQuotes(szText As String) As String
         If String.IsNullOrWhiteSpace(szText) Then
             FixQuotes = ""

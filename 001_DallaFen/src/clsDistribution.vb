@@ -71,7 +71,7 @@ Public Class clsDistribution
 
     Private _tmrUpdate As System.Timers.Timer
 
-    Private _baseAddress As String = "https://api.example/ServicesAPI"
+    Private _baseAddress As String = If(Configuration.ConfigurationManager.AppSettings("ServicesAPI"), "https://api.example/ServicesAPI")
     Public gUpdater As wyDay.Controls.AutomaticUpdaterBackend
     Private _setupFileName As String
 
@@ -124,7 +124,7 @@ Public Class clsDistribution
             Select Case AppCode
                 Case SVCCODE.DOCSVC
 
-                    Dim svcPath As String = clsCommon.GetServiceEXEPath(SVCCODE.DOCSVC)
+                    Dim svcPath As String = basCommon.GetServiceEXEPath(SVCCODE.DOCSVC)
                     Method = "validatedocservice"
                     AuthHeader = GetAuthHeader()
 
@@ -169,7 +169,7 @@ Public Class clsDistribution
 
                 Case SVCCODE.EMSSVC
 
-                    Dim svcPath As String = clsCommon.GetServiceEXEPath(SVCCODE.EMSSVC)
+                    Dim svcPath As String = basCommon.GetServiceEXEPath(SVCCODE.EMSSVC)
                     Method = "validateemsservice"
                     AuthHeader = GetAuthHeader()
 
@@ -213,7 +213,7 @@ Public Class clsDistribution
                     End If
                 Case SVCCODE.PTSVC
 
-                    Dim svcPath As String = clsCommon.GetServiceEXEPath(SVCCODE.PTSVC)
+                    Dim svcPath As String = basCommon.GetServiceEXEPath(SVCCODE.PTSVC)
                     Method = "ValidateCustomerLocationKey"
                     AuthHeader = GetAuthHeader()
 
@@ -275,9 +275,10 @@ Public Class clsDistribution
             httpReq.Headers(HttpRequestHeader.Authorization) = authInfo
 
             httpReq.Timeout = 86400000
-            Dim response As WebResponse = httpReq.GetResponse()
-            Dim responseContent As String = (New StreamReader(response.GetResponseStream)).ReadToEnd
-            Return responseContent
+            Using response As WebResponse = httpReq.GetResponse()
+                Dim responseContent As String = (New StreamReader(response.GetResponseStream)).ReadToEnd
+                Return responseContent
+            End Using
 
         Catch ex As System.Net.WebException
             Return ""
@@ -334,6 +335,10 @@ Public Class clsDistribution
         End Try
     End Function
 
+
+    Private Sub CallServiceTicker(Message As ServiceStatusMessage)
+        PostMethodUsingAuthWObject($"{_baseAddress}/ServiceTicker", GetAuthHeader(), JsonConvert.SerializeObject(Message))
+    End Sub
 
     Public Sub SetupProgramData()
         Try
