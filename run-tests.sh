@@ -10,3 +10,4 @@ until (: > /dev/tcp/127.0.0.1/8710) 2>/dev/null; do sleep 0.2; done
 dotnet build BackEnd.slnx
 # DallaFen's file-encryption test ends in a MsgBox: with no display it throws instead of waiting for a click
 env -u DISPLAY dotnet test --no-build 001_DallaFen/tests
+xvfb-run -a dotnet test --no-build 002_QuaviLix/tests

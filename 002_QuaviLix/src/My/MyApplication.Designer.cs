@@ -40,6 +40,7 @@ namespace QuaviLix.My {
                 frm._consolemode = true;
                 frm.btnInstall_Click(null, null);
                 frm.Close();
+                e.Cancel = true;
             }
             else {
                 global::QuaviLix.My.MyProject.Application.MainForm = new frmInstall();
