@@ -384,7 +384,8 @@ Public Class clsDistribution
 
     End Sub
 
-    Private Sub DownloadProgressChangedEventArgs()
+    Private Sub DownloadProgressChangedEventArgs(sender As Object, e As Net.DownloadProgressChangedEventArgs)
+        RaiseEvent ProgressChanged(sender, e)
     End Sub
 
 #Region "Code Editing"

@@ -85,8 +85,11 @@ Public Class DistributionTests
                                                    reported = SetupFilePath
                                                    completed.Set()
                                                End Sub
+            Dim progressed As New ManualResetEventSlim
+            AddHandler dist.ProgressChanged, Sub(sender, e) If e.BytesReceived = e.TotalBytesToReceive Then progressed.Set()
             dist.DownloadMSIPackage($"{ConfigurationManager.AppSettings("ServicesAPI")}/Setup/DOCSVC", setupFile)
             Assert.True(completed.Wait(20000))
+            Assert.True(progressed.Wait(20000))
             Assert.Equal(setupFile, reported)
             Assert.Equal("Placeholder setup package for DOCSVC" & vbLf, File.ReadAllText(setupFile))
         End Using
