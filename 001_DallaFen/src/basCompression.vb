@@ -61,7 +61,7 @@ Friend Module basCompression
         Dim tmpArrayList As New ArrayList
 
         Dim ZipToUnpack As String = FileName
-        Dim UnzipDir As String = Left(FileName, InStr(FileName, ".") - 1)
+        Dim UnzipDir As String = Path.ChangeExtension(FileName, Nothing)
 
         Console.WriteLine("Extracting file {0} to {1}", ZipToUnpack, UnzipDir)
         Try

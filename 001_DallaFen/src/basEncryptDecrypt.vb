@@ -162,6 +162,10 @@ Public Module basEncryptDecrypt
 
             Return False
 
+        Finally
+            If fsInput IsNot Nothing Then fsInput.Close()
+            If fsOutput IsNot Nothing Then fsOutput.Close()
+
         End Try
 
     End Function

@@ -378,9 +378,10 @@ Public Class clsDistribution
         End Try
     End Sub
 
-    Private Sub DownloadDataCompletedEventArgs()
+    Private Sub DownloadDataCompletedEventArgs(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
 
-        RaiseEvent DownloadCompleted(Me._appCode, Me._setupFileName)
+        ''A failed or cancelled download reports no setup file
+        RaiseEvent DownloadCompleted(Me._appCode, If(e.Error Is Nothing AndAlso Not e.Cancelled, Me._setupFileName, Nothing))
 
     End Sub
 
@@ -425,6 +426,7 @@ Public Class clsDistribution
 
             End If
 
+            If gUpdater IsNot Nothing Then gUpdater.Dispose()
             gUpdater = Nothing
 
             gUpdater = New wyDay.Controls.AutomaticUpdaterBackend With {.GUID = $"{Me._serviceName}-Update", .UpdateType = wyDay.Controls.UpdateType.Automatic, .ServiceName = Me._serviceName}
@@ -535,6 +537,7 @@ Public Class clsDistribution
         If Not Me.disposedValue Then
             If disposing Then
 
+                If Me._tmrUpdate IsNot Nothing Then Me._tmrUpdate.Dispose()
                 If Me.gUpdater IsNot Nothing Then
                     RemoveHandler gUpdater.DownloadingFailed, AddressOf auBackend_FailHandler
                     RemoveHandler gUpdater.ExtractingFailed, AddressOf auBackend_FailHandler

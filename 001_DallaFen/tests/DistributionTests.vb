@@ -92,6 +92,11 @@ Public Class DistributionTests
             Assert.True(progressed.Wait(20000))
             Assert.Equal(setupFile, reported)
             Assert.Equal("Placeholder setup package for DOCSVC" & vbLf, File.ReadAllText(setupFile))
+
+            completed.Reset()
+            dist.DownloadMSIPackage($"{ConfigurationManager.AppSettings("ServicesAPI")}/Setup/NEXADMIN", setupFile)
+            Assert.True(completed.Wait(20000))
+            Assert.Null(reported)
         End Using
     End Sub
 End Class

@@ -50,10 +50,17 @@ namespace QuaviLix
 
                     string setupFile = Path.Combine(Path.GetTempPath(), $"{code}.msi");
                     ManualResetEventSlim downloaded = new ManualResetEventSlim();
-                    dist.DownloadCompleted += (appCode, setupFilePath) => downloaded.Set();
+                    string downloadedFile = null;
+                    dist.DownloadCompleted += (appCode, setupFilePath) => { downloadedFile = setupFilePath; downloaded.Set(); };
                     dist.DownloadMSIPackage(string.Format(ConfigurationManager.AppSettings["SetupURL"], code), setupFile);
                     // The completion is posted to this window's thread: keep its messages going
                     while (!downloaded.Wait(50)) Application.DoEvents();
+                    if (downloadedFile == null)
+                    {
+                        ucProgress1.InstallationSuccessful = false;
+                        Report(code, ucProgress1.SetMessage);
+                        return;
+                    }
 
                     string arguments = $"/i \"{setupFile}\" /qn";
                     if (!string.IsNullOrEmpty(_username)) arguments += $" USERNAME=\"{_username}\"";

@@ -19,7 +19,7 @@ namespace QuaviLix.My {
                 for (int i = 1; (i <= (args.Count() - 1)); i = (i + 1)) {
                     string arg = args[i];
                     if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/l", false) == 0) {
-                        frm.txtLocationKey.EditValue = args[(i + 1)];
+                        frm.txtLocationKey.EditValue = args.ElementAtOrDefault(i + 1);
                     }
                     else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/PTSVC", false) == 0) {
                         frm.chkInstallPartsTrader.Checked = true;
@@ -31,10 +31,10 @@ namespace QuaviLix.My {
                         frm.chkInstallNEXDOC.Checked = true;
                     }
                     else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/USER", false) == 0) {
-                        frm._username = args[(i + 1)];
+                        frm._username = args.ElementAtOrDefault(i + 1);
                     }
                     else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/PASSWORD", false) == 0) {
-                        frm._password = args[(i + 1)];
+                        frm._password = args.ElementAtOrDefault(i + 1);
                     }
                 }
                 frm._consolemode = true;
