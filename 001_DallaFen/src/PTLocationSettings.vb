@@ -13,7 +13,7 @@ Public Class PTLocationSettings
     Private m_PTServiceEndpoint As String
     Private m_TokenURL As String
     Private m_ShopMailURL As String
-    Private m_ConnectionString As String
+    Private m_DBConnectionString As String
     Private m_ShopMailReferenceID As String
     Private m_PTClientID As String
     Private m_PTClientSecret As String
@@ -121,10 +121,10 @@ Public Class PTLocationSettings
 
     Public Property DBConnectionString As String
         Get
-            Return m_ConnectionString
+            Return m_DBConnectionString
         End Get
         Set(value As String)
-            m_ConnectionString = value
+            m_DBConnectionString = value
         End Set
     End Property
 

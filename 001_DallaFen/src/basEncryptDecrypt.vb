@@ -53,8 +53,8 @@ Public Module basEncryptDecrypt
             bytDataToHash(i) = Asc(chrData(i))
         Next
 
-        Dim SHA384 As New System.Security.Cryptography.SHA512Managed
-        Dim bytResult As Byte() = SHA384.ComputeHash(bytDataToHash)
+        Dim SHA512 As New System.Security.Cryptography.SHA512Managed
+        Dim bytResult As Byte() = SHA512.ComputeHash(bytDataToHash)
 
         Dim bytIV(15) As Byte
 

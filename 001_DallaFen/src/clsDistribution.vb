@@ -118,8 +118,7 @@ Public Class clsDistribution
             Dim Method As String = String.Empty
             Dim AuthHeader As String = String.Empty
             Dim AuthResponse As String = String.Empty
-            Dim UseMarketData As String = String.Empty
-            Dim HasMarketData As Boolean = False
+            Dim IsLocationValid As Boolean = False
 
             Select Case AppCode
                 Case SVCCODE.DOCSVC
@@ -135,7 +134,7 @@ Public Class clsDistribution
                     AuthResponse = PostMethodUsingAuth(requestUri.ToString, AuthHeader)
 
                     If AuthResponse Is Nothing Or String.IsNullOrWhiteSpace(AuthResponse) Then
-                        HasMarketData = False
+                        IsLocationValid = False
                     Else
                         Dim files As ServicesFiles = JsonConvert.DeserializeObject(Of ServicesFiles)(AuthResponse)
 
@@ -164,7 +163,7 @@ Public Class clsDistribution
 
                         basCommon.ConvertFromBase64String(files.ServiceSettings, $"{svcPath}\ZENVODORDocSvcSettings.json")
 
-                        HasMarketData = True
+                        IsLocationValid = True
                     End If
 
                 Case SVCCODE.EMSSVC
@@ -180,7 +179,7 @@ Public Class clsDistribution
                     AuthResponse = PostMethodUsingAuth(requestUri.ToString, AuthHeader)
 
                     If AuthResponse Is Nothing Or String.IsNullOrWhiteSpace(AuthResponse) Then
-                        HasMarketData = False
+                        IsLocationValid = False
                     Else
                         Dim files As ServicesFiles = JsonConvert.DeserializeObject(Of ServicesFiles)(AuthResponse)
 
@@ -209,7 +208,7 @@ Public Class clsDistribution
                         ''Write Settings to json file
                         basCommon.ConvertFromBase64String(files.ServiceSettings, $"{svcPath}\NEXEMSSvcSettings.json")
 
-                        HasMarketData = True
+                        IsLocationValid = True
                     End If
                 Case SVCCODE.PTSVC
 
@@ -224,7 +223,7 @@ Public Class clsDistribution
                     AuthResponse = GetMethodUsingHeaderAuth(requestUri.ToString, AuthHeader)
 
                     If AuthResponse Is Nothing Or String.IsNullOrWhiteSpace(AuthResponse) Then
-                        HasMarketData = False
+                        IsLocationValid = False
                     Else
                         Dim locSettings As PTLocationSettings = JsonConvert.DeserializeObject(Of PTLocationSettings)(AuthResponse)
 
@@ -254,11 +253,11 @@ Public Class clsDistribution
                             stwrtr.WriteLine(AuthResponse)
                         End Using
 
-                        HasMarketData = True
+                        IsLocationValid = True
                     End If
             End Select
 
-            Return HasMarketData
+            Return IsLocationValid
 
         Catch ex As Exception
             Throw ex
@@ -367,9 +366,9 @@ Public Class clsDistribution
 
             Using client As New WebClient()
                 client.DownloadFileAsync(New Uri(SetupFileURL), FileName)
-                AddHandler client.DownloadFileCompleted, AddressOf DownloadDataCompletedEventArgs
+                AddHandler client.DownloadFileCompleted, AddressOf Client_DownloadFileCompleted
 
-                AddHandler client.DownloadProgressChanged, AddressOf DownloadProgressChangedEventArgs
+                AddHandler client.DownloadProgressChanged, AddressOf Client_DownloadProgressChanged
 
             End Using
 
@@ -378,18 +377,18 @@ Public Class clsDistribution
         End Try
     End Sub
 
-    Private Sub DownloadDataCompletedEventArgs(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+    Private Sub Client_DownloadFileCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
 
         ''A failed or cancelled download reports no setup file
         RaiseEvent DownloadCompleted(Me._appCode, If(e.Error Is Nothing AndAlso Not e.Cancelled, Me._setupFileName, Nothing))
 
     End Sub
 
-    Private Sub DownloadProgressChangedEventArgs(sender As Object, e As Net.DownloadProgressChangedEventArgs)
+    Private Sub Client_DownloadProgressChanged(sender As Object, e As DownloadProgressChangedEventArgs)
         RaiseEvent ProgressChanged(sender, e)
     End Sub
 
-#Region "Code Editing"
+#Region "Automatic Updates"
     ''This will run automatic updates
     ''1. App is loaded everyhour to check for updates
 
