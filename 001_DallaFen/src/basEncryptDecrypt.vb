@@ -182,9 +182,7 @@ Public Module basEncryptDecrypt
             cs.Write(inputBuffer, 0, inputBuffer.Length)
             cs.FlushFinalBlock()
 
-            Dim str As String = System.Text.Encoding.UTF8.GetString(ms.ToArray)
-
-            Return str
+            Return System.Text.Encoding.UTF8.GetString(ms.ToArray)
 
         Catch ex As Exception
 

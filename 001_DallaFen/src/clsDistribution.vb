@@ -80,7 +80,7 @@ Public Class clsDistribution
     Public Function GetManifestList() As String
         Try
 
-            Dim url As String = $"{_baseAddress}/{"ManifestList"}/{AppCode}"
+            Dim url As String = $"{_baseAddress}/ManifestList/{AppCode}"
 
             Dim requestUri As New Uri(url)
             Dim authHeader As String = GetAuthHeader()
@@ -158,7 +158,7 @@ Public Class clsDistribution
 
                         File.Move(newXMLFile, connfilePath)
 
-                        Logging.LogDebug(AppCode, $"Remove {connStringFile.ToString}")
+                        Logging.LogDebug(AppCode, $"Remove {connStringFile}")
                         File.Delete(connStringFile) ''Delete the compress file
 
                         basCommon.ConvertFromBase64String(files.ServiceSettings, $"{svcPath}\ZENVODORDocSvcSettings.json")
@@ -202,7 +202,7 @@ Public Class clsDistribution
 
                         File.Move(newXMLFile, connfilePath)
 
-                        Logging.LogDebug(AppCode, $"Remove {connStringFile.ToString}")
+                        Logging.LogDebug(AppCode, $"Remove {connStringFile}")
                         File.Delete(connStringFile) ''Delete the compress file
 
                         ''Write Settings to json file
@@ -245,7 +245,7 @@ Public Class clsDistribution
 
                         File.Move(newXMLFile, connfilePath)
 
-                        Logging.LogDebug(AppCode, $"Remove {connStringFile.ToString}")
+                        Logging.LogDebug(AppCode, $"Remove {connStringFile}")
                         File.Delete(connStringFile) ''Delete the compress file
 
 
@@ -267,16 +267,15 @@ Public Class clsDistribution
     Private Function GetMethodUsingHeaderAuth(Geturl As String, AuthHeader As String) As String
         Try
             Dim httpReq As HttpWebRequest
-            httpReq = CType(WebRequest.Create($"{Geturl}"), HttpWebRequest)
+            httpReq = CType(WebRequest.Create(Geturl), HttpWebRequest)
 
             Dim authEncoded As String = Convert.ToBase64String(Encoding.ASCII.GetBytes(AuthHeader))
-            Dim authInfo = $"{"Basic"} {authEncoded}"
+            Dim authInfo = $"Basic {authEncoded}"
             httpReq.Headers(HttpRequestHeader.Authorization) = authInfo
 
             httpReq.Timeout = 86400000
             Using response As WebResponse = httpReq.GetResponse()
-                Dim responseContent As String = (New StreamReader(response.GetResponseStream)).ReadToEnd
-                Return responseContent
+                Return (New StreamReader(response.GetResponseStream)).ReadToEnd
             End Using
 
         Catch ex As System.Net.WebException
@@ -290,15 +289,14 @@ Public Class clsDistribution
             Dim request As HttpWebRequest = CType(HttpWebRequest.Create(URL), HttpWebRequest)
             request.Method = "POST"
             Dim authEncoded As String = Convert.ToBase64String(Encoding.ASCII.GetBytes(AuthHeader))
-            Dim authInfo = $"{"Basic"} {authEncoded}"
+            Dim authInfo = $"Basic {authEncoded}"
             request.Headers(HttpRequestHeader.Authorization) = authInfo
             request.ContentLength = 0
 
             Dim response As HttpWebResponse = request.GetResponse()
 
             Using reader As New StreamReader(response.GetResponseStream())
-                Dim responseText As String = reader.ReadToEnd
-                Return responseText
+                Return reader.ReadToEnd
             End Using
 
         Catch ex As Exception
@@ -311,7 +309,7 @@ Public Class clsDistribution
             Dim request As HttpWebRequest = CType(HttpWebRequest.Create(URL), HttpWebRequest)
             request.Method = "POST"
             Dim authEncoded As String = Convert.ToBase64String(Encoding.ASCII.GetBytes(AuthHeader))
-            Dim authInfo = $"{"Basic"} {authEncoded}"
+            Dim authInfo = $"Basic {authEncoded}"
             request.Headers(HttpRequestHeader.Authorization) = authInfo
             Dim contentBytes As Byte() = Encoding.UTF8.GetBytes(Content)
             request.ContentLength = contentBytes.Length
@@ -324,8 +322,7 @@ Public Class clsDistribution
             Dim response As HttpWebResponse = request.GetResponse()
 
             Using reader As New StreamReader(response.GetResponseStream())
-                Dim responseText As String = reader.ReadToEnd
-                Return responseText
+                Return reader.ReadToEnd
             End Using
 
         Catch ex As Exception
@@ -360,12 +357,11 @@ Public Class clsDistribution
     Public Sub DownloadMSIPackage(URL As String, FileName As String)
         Try
 
-            Dim SetupFileURL As String = URL
             Me._setupFileName = FileName
 
 
             Using client As New WebClient()
-                client.DownloadFileAsync(New Uri(SetupFileURL), FileName)
+                client.DownloadFileAsync(New Uri(URL), FileName)
                 AddHandler client.DownloadFileCompleted, AddressOf Client_DownloadFileCompleted
 
                 AddHandler client.DownloadProgressChanged, AddressOf Client_DownloadProgressChanged
@@ -468,7 +464,7 @@ Public Class clsDistribution
     Private Sub auBackend_ReadyToBeInstalled(sender As Object, e As EventArgs)
 
         If gUpdater.UpdateStepOn = wyDay.Controls.UpdateStepOn.UpdateReadyToInstall Then
-            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = $"Autoupdate status: Update ready to be installed.", .MessageDateTime = Now, .MessageType = "INFO"})
+            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = "Autoupdate status: Update ready to be installed.", .MessageDateTime = Now, .MessageType = "INFO"})
             CallServiceTicker(New ServiceStatusMessage With {.ZENVODORCustomerLocID = ZENVODORCustomerLocID, .AppCode = _appCode.ToString, .MessageType = MessageType.ReadyToBeInstalled, .Message = "Update is ready to be installed"})
 
             gUpdater.InstallNow()
@@ -479,7 +475,7 @@ Public Class clsDistribution
 
     Private Sub auBackend_UpdateSuccessful(sender As Object, e As EventArgs)
         Try
-            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = $"Autoupdate status: Update installed.", .MessageDateTime = Now, .MessageType = "INFO"})
+            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = "Autoupdate status: Update installed.", .MessageDateTime = Now, .MessageType = "INFO"})
             CallServiceTicker(New ServiceStatusMessage With {.ZENVODORCustomerLocID = ZENVODORCustomerLocID, .AppCode = _appCode.ToString, .MessageType = MessageType.UpdateSuccessful, .Message = "Update successful"})
 
         Catch ex As Exception
@@ -489,7 +485,7 @@ Public Class clsDistribution
 
     Private Sub auBackend_BeforeDownloading(sender As Object, e As EventArgs)
         Try
-            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = $"Autoupdate status: Starting download.", .MessageDateTime = Now, .MessageType = "INFO"})
+            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = "Autoupdate status: Starting download.", .MessageDateTime = Now, .MessageType = "INFO"})
             CallServiceTicker(New ServiceStatusMessage With {.ZENVODORCustomerLocID = ZENVODORCustomerLocID, .AppCode = _appCode.ToString, .MessageType = MessageType.BeforeDownloading, .Message = "Starting download process"})
 
         Catch ex As Exception
@@ -499,7 +495,7 @@ Public Class clsDistribution
 
     Private Sub auBackend_BeforeExtracting(sender As Object, e As EventArgs)
         Try
-            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = $"Autoupdate status: Extracting download.", .MessageDateTime = Now, .MessageType = "INFO"})
+            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = "Autoupdate status: Extracting download.", .MessageDateTime = Now, .MessageType = "INFO"})
             CallServiceTicker(New ServiceStatusMessage With {.ZENVODORCustomerLocID = ZENVODORCustomerLocID, .AppCode = _appCode.ToString, .MessageType = MessageType.BeforeExtracting, .Message = "Starting extract process"})
 
         Catch ex As Exception
@@ -509,7 +505,7 @@ Public Class clsDistribution
 
     Private Sub auBackend_UpToDate(sender As Object, e As EventArgs)
         Try
-            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = $"Autoupdate status: service up-to-date", .MessageDateTime = Now, .MessageType = "INFO"})
+            Logging.LogInfo(_appCode, New LogSettings With {.Source = "", .ID = "", .Message = "Autoupdate status: service up-to-date", .MessageDateTime = Now, .MessageType = "INFO"})
             CallServiceTicker(New ServiceStatusMessage With {.ZENVODORCustomerLocID = ZENVODORCustomerLocID, .AppCode = _appCode.ToString, .MessageType = MessageType.UpToDate, .Message = "Service update-to-date."})
 
         Catch ex As Exception
