@@ -15,7 +15,7 @@ namespace QuaviLix
         internal string _password;
         internal bool _consolemode;
 
-        public frmInstall() : base()
+        public frmInstall()
         {
             InitializeComponent();
         }

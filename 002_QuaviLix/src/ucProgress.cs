@@ -6,7 +6,7 @@ namespace QuaviLix
 
     public partial class ucProgress : DevExpress.XtraEditors.XtraUserControl
     {
-        public ucProgress() : base()
+        public ucProgress()
         {
             InitializeComponent();
         }

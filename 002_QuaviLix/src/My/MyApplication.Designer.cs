@@ -14,26 +14,26 @@ namespace QuaviLix.My {
         }
         private void MyApplication_Startup(object sender, global::Microsoft.VisualBasic.ApplicationServices.StartupEventArgs e) {
             string[] args = global::System.Environment.GetCommandLineArgs();
-            if (args.Count() > 4) {
+            if (args.Length > 4) {
                 frmInstall frm = new frmInstall();
-                for (int i = 1; (i <= (args.Count() - 1)); i = (i + 1)) {
+                for (int i = 1; i < args.Length; i++) {
                     string arg = args[i];
-                    if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/l", false) == 0) {
+                    if (arg == "/l") {
                         frm.txtLocationKey.EditValue = args.ElementAtOrDefault(i + 1);
                     }
-                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/PTSVC", false) == 0) {
+                    else if (arg == "/PTSVC") {
                         frm.chkInstallPartsTrader.Checked = true;
                     }
-                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/EMSSVC", false) == 0) {
+                    else if (arg == "/EMSSVC") {
                         frm.chkInstallNEXEMS.Checked = true;
                     }
-                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/DOCSVC", false) == 0) {
+                    else if (arg == "/DOCSVC") {
                         frm.chkInstallNEXDOC.Checked = true;
                     }
-                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/USER", false) == 0) {
+                    else if (arg == "/USER") {
                         frm._username = args.ElementAtOrDefault(i + 1);
                     }
-                    else if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(arg, "/PASSWORD", false) == 0) {
+                    else if (arg == "/PASSWORD") {
                         frm._password = args.ElementAtOrDefault(i + 1);
                     }
                 }
