@@ -361,11 +361,12 @@ Public Class clsDistribution
 
 
             Using client As New WebClient()
-                client.DownloadFileAsync(New Uri(URL), FileName)
                 AddHandler client.DownloadFileCompleted, AddressOf Client_DownloadFileCompleted
 
                 AddHandler client.DownloadProgressChanged, AddressOf Client_DownloadProgressChanged
 
+                ''Handlers go on first: with no synchronization context the download can end before this returns
+                client.DownloadFileAsync(New Uri(URL), FileName)
             End Using
 
         Catch ex As Exception
