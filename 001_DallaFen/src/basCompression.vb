@@ -60,12 +60,11 @@ Friend Module basCompression
 
         Dim tmpArrayList As New ArrayList
 
-        Dim ZipToUnpack As String = FileName
         Dim UnzipDir As String = Path.ChangeExtension(FileName, Nothing)
 
-        Console.WriteLine("Extracting file {0} to {1}", ZipToUnpack, UnzipDir)
+        Console.WriteLine("Extracting file {0} to {1}", FileName, UnzipDir)
         Try
-            Using zip As ZipFile = ZipFile.Read(ZipToUnpack)
+            Using zip As ZipFile = ZipFile.Read(FileName)
                 Dim e As ZipEntry
                 For Each e In zip
 
